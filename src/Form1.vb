@@ -214,7 +214,7 @@ Public Class Form1
         btnSerialSearch.Enabled = False
         lblResult.Text = "Searching for " & txtSerialSearch.Text
         AddHandler wc_serialSearch.DownloadStringCompleted, AddressOf webClient_DownloadStringCompleted
-        Dim strApiUrl As String = "http://www.contoso.example/tools/lookup.asp?serial=" & txtSerialSearch.Text
+        Dim strApiUrl As String = My.Settings.SerialLookupUrl & txtSerialSearch.Text
         wc_serialSearch.DownloadStringAsync(New Uri(strApiUrl))
     End Sub
 

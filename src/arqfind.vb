@@ -18,7 +18,7 @@ Public Class ARQFind
 
     Private Broadcast As UdpClient = New UdpClient(BROADCAST_PORT)
 
-    Private BroadcastEndpoint As IPEndPoint = New IPEndPoint(IPAddress.Broadcast, BROADCAST_PORT)
+    Private BroadcastEndpoint As IPEndPoint = New IPEndPoint(IPAddress.Parse(My.Settings.BroadcastAddress), BROADCAST_PORT)
 
     Private BROADCAST_MESSAGE As String = "ARQFIND ROLLCALL:\x00"
 

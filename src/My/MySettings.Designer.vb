@@ -39,5 +39,39 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("255.255.255.255")> _
+        Public ReadOnly Property BroadcastAddress() As String
+            Get
+                Return CType(Me("BroadcastAddress"), String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://www.contoso.example/tools/lookup.asp?serial=")> _
+        Public ReadOnly Property SerialLookupUrl() As String
+            Get
+                Return CType(Me("SerialLookupUrl"), String)
+            End Get
+        End Property
     End Class
+End Namespace
+
+Namespace My
+
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute(), _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()> _
+    Friend Module MySettingsProperty
+
+        <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")> _
+        Friend ReadOnly Property Settings() As Global.FindMyServer.My.MySettings
+            Get
+                Return Global.FindMyServer.My.MySettings.Default
+            End Get
+        End Property
+    End Module
 End Namespace
