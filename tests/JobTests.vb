@@ -1,5 +1,3 @@
-Imports FindMyServer
-
 ' One test a job of FindMyServer, through Form1 as the program joins it, against the stand-ins.
 Public Class JobTests
     <Fact>

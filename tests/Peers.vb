@@ -1,6 +1,5 @@
 Imports System.Reflection
 Imports System.Threading
-Imports FindMyServer
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
@@ -66,7 +65,7 @@ Module Peers
     End Sub
 
     ' Runs action, answers the message box it shows with the button of that result, and returns
-    ' the box's caption and text.
+    ' the box's caption and text (Mono's message box keeps the text in msgbox_text).
     Function Answer(result As DialogResult, action As Action) As String
         Dim seen As String = Nothing
         Dim timer As New Windows.Forms.Timer With {.Interval = 100}

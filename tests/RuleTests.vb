@@ -1,5 +1,3 @@
-Imports FindMyServer
-
 ' The rules the scan rests on: reading a roll call reply, and turning it into a grid row.
 Public Class RuleTests
     Private Const Reply = "ROLLCALL REPLY:" & vbLf & "ARQNAME:Den" & vbLf & "serialnum: X1 " & vbLf & "hwaddr:00-11" & vbLf &
