@@ -1,6 +1,7 @@
 ' Stand-in for explorer.exe, Windows' shell, which Form1 asks to open a device's page in the
 ' default browser. Not the real thing: it fetches the URL it is given and prints the URL, the
-' HTTP status and the page's first line. Under Mono, Process.Start runs it when it is on PATH.
+' HTTP status and the page's first line. Mono's Process.Start finds it on PATH and runs it as
+' "mono explorer.exe", so the program's working directory must hold it (stubs/run sees to that).
 Imports System.IO
 Imports System.Net
 
