@@ -224,6 +224,11 @@ Public Class Form1
     ''' </summary>
     Private Sub webClient_DownloadStringCompleted(sender As Object, e As System.Net.DownloadStringCompletedEventArgs)
         btnSerialSearch.Enabled = True
+        ' e.Result throws when the download failed or was cancelled.
+        If e.Error IsNot Nothing OrElse e.Cancelled Then
+            MsgBox("Search for serial " & txtSerialSearch.Text.ToUpper() & " failed" & If(e.Error Is Nothing, "", ": " & e.Error.Message), MsgBoxStyle.Critical)
+            Exit Sub
+        End If
         Dim strJsonResult As String = e.Result
         Dim mySearchResult As SearchResult = JsonConvert.DeserializeObject(Of SearchResult)(strJsonResult)
         ' A status of "fail" means no match. Any other reply is shown as a single row.

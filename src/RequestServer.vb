@@ -24,7 +24,7 @@ Public Class ReQuestServer
 
         ' build a dictionary for easier parsing
         For Each line In arqfindresponse.Split(Chr(10))
-            Dim parts() = line.Split(":")
+            Dim parts() = line.Split({":"c}, 2)
 
 
             If parts.Length < 2 Then
@@ -32,8 +32,7 @@ Public Class ReQuestServer
             End If
 
             Dim key As String = parts(0).ToLower
-            ' The value is the text between the first and second colon. Any further
-            ' colon-separated parts are dropped.
+            ' The value is everything after the first colon, further colons included.
             Dim value As String = parts(1)
 
             ' A key that repeats in the reply makes Add throw.

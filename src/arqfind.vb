@@ -20,13 +20,13 @@ Public Class ARQFind
 
     Private BroadcastEndpoint As IPEndPoint = New IPEndPoint(IPAddress.Parse(My.Settings.BroadcastAddress), BROADCAST_PORT)
 
-    Private BROADCAST_MESSAGE As String = "ARQFIND ROLLCALL:\x00"
+    Private BROADCAST_MESSAGE As String = "ARQFIND ROLLCALL:" & vbNullChar
 
     Private ListenerUdp As Thread = New Thread(AddressOf UdpListener)
 
     Private LISTEN_PORT As Short = 3661
 
-    Private Listener As UdpClient = New UdpClient()
+    Private Listener As UdpClient
 
     Private ListenerEndPoint As IPEndPoint = New IPEndPoint(IPAddress.Any, LISTEN_PORT)
 
@@ -84,10 +84,10 @@ Public Class ARQFind
                 ' Get IPAdress as String from ListenerEndPoint
                 receivedMessageIpAddress = ListenerEndPoint.Address.ToString()
                 Dim rqserver As New ReQuestServer(receivedMessage, receivedMessageIpAddress)
-                If ((rqserver.Serial <> "ARQ750RnD")) Then
-                    ' A second reply with the same Hwaddr makes Add throw, and the catch below
-                    ' then ends listening.
-                    Me.FoundDevices.Add(rqserver.Hwaddr, rqserver)
+                ' Datagrams without the reply marker are no device. A second reply with the same
+                ' Hwaddr replaces the first.
+                If (receivedMessage.Contains(REPLY_MESSAGE) AndAlso (rqserver.Serial <> "ARQ750RnD")) Then
+                    Me.FoundDevices(rqserver.Hwaddr) = rqserver
                 End If
                 Threading.Thread.Sleep(100)
             End While

@@ -18,6 +18,16 @@ Public Class JobTests
         Assert.Equal({"127.0.0.3:8081", "127.0.0.5:8080", "127.0.0.2:8080"}, Column(form, "colIP"))
         Assert.Equal({"3.4.0", "7.2.1", "7.2.1"}, Column(form, "colFirmware"))
         Assert.True(form.btnConnect.Enabled AndAlso form.chkQCMode.Enabled)
+        ' A device that answers twice is listed once, and replies after it are still read.
+        form.btnScan.PerformClick()
+        Using device As New Net.Sockets.UdpClient()
+            For Each name In {"Den", "Den", "Eve"}
+                Dim reply = Text.Encoding.UTF8.GetBytes("ROLLCALL REPLY:" & vbLf & "arqname:" & name & vbLf & "hwaddr:" & name & vbLf)
+                device.Send(reply, reply.Length, "127.0.0.1", 3661)
+            Next
+        End Using
+        Assert.True(WaitFor(Function() form.btnScan.Enabled))
+        Assert.Equal({"Den", "Eve", "Lobby", "Studio A", "Studio B"}, Column(form, "colServerName"))
     End Sub
 
     <Fact>
@@ -108,6 +118,15 @@ Public Class JobTests
             form.txtSerialSearch.Text = serial
             Assert.EndsWith(": No results for serial " & serial.ToUpper(), Answer(DialogResult.OK, AddressOf form.btnSerialSearch.PerformClick))
         Next
+        ' The lookup site can't be reached: the failure is told.
+        FindMyServer.My.MySettings.Default("SerialLookupUrl") = "http://127.0.0.1:8091/tools/lookup.asp?serial="
+        form.txtSerialSearch.Text = "nope1"
+        Try
+            Assert.Contains(": Search for serial NOPE1 failed: ", Answer(DialogResult.OK, AddressOf form.btnSerialSearch.PerformClick))
+        Finally
+            FindMyServer.My.MySettings.Default("SerialLookupUrl") = "http://127.0.0.1:8090/tools/lookup.asp?serial="
+        End Try
+        Assert.True(form.btnSerialSearch.Enabled)
     End Sub
 
     <Fact>
