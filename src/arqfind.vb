@@ -84,7 +84,7 @@ Public Class ARQFind
                 ' Get IPAdress as String from ListenerEndPoint
                 receivedMessageIpAddress = ListenerEndPoint.Address.ToString()
                 Dim rqserver As New ReQuestServer(receivedMessage, receivedMessageIpAddress)
-                ' Datagrams without the reply marker are no device. A second reply with the same
+                ' Datagrams without the reply marker are not device replies. A second reply with the same
                 ' Hwaddr replaces the first.
                 If (receivedMessage.Contains(REPLY_MESSAGE) AndAlso (rqserver.Serial <> "ARQ750RnD")) Then
                     Me.FoundDevices(rqserver.Hwaddr) = rqserver
