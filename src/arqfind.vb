@@ -22,7 +22,7 @@ Public Class ARQFind
 
     Private BROADCAST_MESSAGE As String = "ARQFIND ROLLCALL:" & vbNullChar
 
-    Private ListenerUdp As Thread = New Thread(AddressOf UdpListener)
+    Private ListenerThread As Thread = New Thread(AddressOf UdpListener)
 
     Private LISTEN_PORT As Short = 3661
 
@@ -40,7 +40,7 @@ Public Class ARQFind
     Public Sub New(xtimeout As Integer)
         timeout = xtimeout
         ' Replacing the WithEvents field keeps the Handles wiring, so the timer that fires
-        ' aTimer_Elapsed has the interval given here.
+        ' searchTimer_Elapsed has the interval given here.
         searchTimer = New Timers.Timer(timeout)
         ' Binds the listener to port 3661 so replies to the roll call can be received.
         Listener = New UdpClient(LISTEN_PORT)
@@ -63,8 +63,8 @@ Public Class ARQFind
         searchTimer.Start()
         progressTimer.Start()
         ' As a foreground thread it keeps the process alive until the loop ends.
-        ListenerUdp.IsBackground = False
-        ListenerUdp.Start()
+        ListenerThread.IsBackground = False
+        ListenerThread.Start()
     End Sub
 
     Public Sub StopListener()
@@ -78,7 +78,7 @@ Public Class ARQFind
             Dim receivedMessageIpAddress As String
             While (Not stopped)
                 ' Receive blocks, and stopped is read only between datagrams. Closing Listener in
-                ' aTimer_Elapsed makes Receive throw, which ends the loop.
+                ' searchTimer_Elapsed makes Receive throw, which ends the loop.
                 requestData = Listener.Receive(ListenerEndPoint)
                 receivedMessage = Encoding.UTF8.GetString(requestData)
                 ' Get IPAdress as String from ListenerEndPoint
@@ -107,7 +107,7 @@ Public Class ARQFind
     ''' Timers.Timer raises Elapsed on a thread-pool thread, so scanning handlers run off the UI
     ''' thread.
     ''' </summary>
-    Private Sub aTimer_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles searchTimer.Elapsed
+    Private Sub searchTimer_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles searchTimer.Elapsed
         Debug.WriteLine("Timer elapsed")
         searchTimer.Stop()
         progressTimer.Stop()
