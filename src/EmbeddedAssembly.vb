@@ -47,7 +47,7 @@ Public Class EmbeddedAssembly
         End Using
 
         ' Fix references bug
-        Dim bCorrupted As Boolean = False
+        Dim bFileMatches As Boolean = False
         Dim filePath As String = ""
         Using sha1 = New SHA1CryptoServiceProvider()
             '====================================,
@@ -67,19 +67,17 @@ Public Class EmbeddedAssembly
                 Dim fileHash = BitConverter.ToString(sha1.ComputeHash(fileBA)).Replace("-", [String].Empty)
 
                 If resHash = fileHash Then
-                    ' True here means the temp file already matches the resource, so it is not
-                    ' rewritten.
-                    bCorrupted = True
+                    bFileMatches = True
                 Else
-                    bCorrupted = False
+                    bFileMatches = False
                 End If
             Else
-                bCorrupted = False
+                bFileMatches = False
             End If
 
         End Using
 
-        If Not bCorrupted Then
+        If Not bFileMatches Then
             File.WriteAllBytes(filePath, ba)
         End If
 
