@@ -92,14 +92,12 @@ Public Class Form1
         Next
         btnConnect.Enabled = af.FoundDevices.Count > 0
         chkQCMode.Enabled = af.FoundDevices.Count > 0
-        ' Column 1 is colServerName in the designer order, so reordering the columns changes the
-        ' sort key.
-        grid.Sort(grid.Columns(1), ListSortDirection.Ascending)
+        grid.Sort(grid.Columns("colServerName"), ListSortDirection.Ascending)
         grid.ClearSelection()
     End Sub
 
     ' Wasn't raising at DoubleClick event, so I'm just using this. Selecting any element will update the action buttons for every selected server
-    Private Sub DataGridView1_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles grid.CellClick
+    Private Sub grid_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles grid.CellClick
         ' Clicks on headers give an index of -1 and are ignored.
         If e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 Then
             Dim row As DataGridViewRow = grid.Rows(e.RowIndex)
@@ -112,20 +110,20 @@ Public Class Form1
     End Sub
 
     ' Double-click any row to launch web browser
-    Private Sub DataGridView1_CellMouseDoubleClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles grid.CellMouseDoubleClick
+    Private Sub grid_CellMouseDoubleClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles grid.CellMouseDoubleClick
         If e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 Then
             Dim row As DataGridViewRow = grid.Rows(e.RowIndex)
-            Dim ip_address As String = "http://" & row.Cells("colIP").Value
+            Dim url As String = "http://" & row.Cells("colIP").Value
             ' Passing the http URL to explorer.exe opens it in the default browser.
-            System.Diagnostics.Process.Start("explorer.exe", ip_address)
+            System.Diagnostics.Process.Start("explorer.exe", url)
         End If
     End Sub
 
     Private Sub btnConnect_Click(sender As Object, e As EventArgs) Handles btnConnect.Click
         If grid.SelectedRows.Count = 0 Then Exit Sub
         Dim row As DataGridViewRow = grid.SelectedRows(0)
-        Dim ip_address As String = "http://" & row.Cells("colIP").Value
-        System.Diagnostics.Process.Start("explorer.exe", ip_address)
+        Dim url As String = "http://" & row.Cells("colIP").Value
+        System.Diagnostics.Process.Start("explorer.exe", url)
     End Sub
 #End Region
 
@@ -139,7 +137,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub btnAllZonesStop_Click(sender As Button, e As EventArgs) Handles btnAllZonesStop.Click, btnAllZonesPlay.Click,
+    Private Sub QCButtons_Click(sender As Button, e As EventArgs) Handles btnAllZonesStop.Click, btnAllZonesPlay.Click,
         btnReboot.Click, btnPowerOff.Click, btnEject.Click
         If grid.SelectedRows.Count = 0 Then Exit Sub
 
